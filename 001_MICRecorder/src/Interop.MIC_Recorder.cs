@@ -25,19 +25,15 @@ namespace MIC_Recorder
 		void Err([In, MarshalAs(UnmanagedType.BStr), Out] ref string FunctionName, [In, Out] ref int ErrorNumber, [In, MarshalAs(UnmanagedType.BStr), Out] ref string ErrorDecription);
 	}
 	[ComVisible(false)]
-	[TypeLibType(16)]
 	public delegate void __cMIC_DoneRecordEventHandler();
 
 	[ComVisible(false)]
-	[TypeLibType(16)]
 	public delegate void __cMIC_ErrEventHandler([In, MarshalAs(UnmanagedType.BStr), Out] ref string FunctionName, [In, Out] ref int ErrorNumber, [In, MarshalAs(UnmanagedType.BStr), Out] ref string ErrorDecription);
 
 	[ComVisible(false)]
-	[TypeLibType(16)]
 	public delegate void __cMIC_InBufferEventHandler([In, Out] ref int pBytes, [In, Out] ref int nSize);
 
 	[ComVisible(false)]
-	[TypeLibType(16)]
 	public delegate void __cMIC_InMeterEventHandler([In, Out] ref short Meter);
 
 	/// <summary>
@@ -582,6 +578,26 @@ namespace MIC_Recorder
 
 		[MethodImpl(MethodImplOptions.InternalCall)]
 		public virtual extern int WindowProc([In] int hwnd, [In] int iMsg, [In] int wParam, [In] int lParam);
+
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		public virtual extern void _VtblGap7_485();
+
+		[DispId(1745027154)]
+		public virtual extern bool CutSilence { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+		[DispId(1745027153)]
+		public virtual extern int CutSilenceVal { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+		[DispId(1745027152)]
+		public virtual extern bool MeterIn { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+		public virtual extern event __cMIC_DoneRecordEventHandler DoneRecord;
+
+		public virtual extern event __cMIC_InMeterEventHandler InMeter;
+
+		public virtual extern event __cMIC_InBufferEventHandler InBuffer;
+
+		public virtual extern event __cMIC_ErrEventHandler Err;
 	}
 
 	[Guid("8BC89CD4-806E-494E-86F6-F7D129DE51C4"), ComImport, TypeLibType(4304)]
@@ -645,5 +661,90 @@ namespace MIC_Recorder
 
 		[DispId(1610809463), MethodImpl(MethodImplOptions.InternalCall)]
 		bool IsPreScreen();
+
+		[DispId(1745027154)]
+		bool CutSilence { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+		[DispId(1745027153)]
+		int CutSilenceVal { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+
+		[DispId(1745027152)]
+		bool MeterIn { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+	}
+
+	[ComImport, Guid("8BC89CD4-806E-494E-86F6-F7D129DE51C4"), CoClass(typeof(cMICClass))]
+	public interface cMIC : _cMIC, __cMIC_Event
+	{
+	}
+
+	[ComImport, Guid("D8E8D147-104C-40DA-AE92-4263F4205C6C"), CoClass(typeof(ISubclassClass))]
+	public interface ISubclass : _ISubclass
+	{
+	}
+
+	[ComEventInterface(typeof(__cMIC), typeof(__cMIC_EventProvider)), ComVisible(false), TypeLibType(16)]
+	public interface __cMIC_Event
+	{
+		event __cMIC_DoneRecordEventHandler DoneRecord;
+
+		event __cMIC_InMeterEventHandler InMeter;
+
+		event __cMIC_InBufferEventHandler InBuffer;
+
+		event __cMIC_ErrEventHandler Err;
+	}
+
+	internal sealed partial class __cMIC_EventProvider
+	{
+		event __cMIC_DoneRecordEventHandler __cMIC_Event.DoneRecord
+		{
+			add { this.add_DoneRecord(value); }
+			remove { this.remove_DoneRecord(value); }
+		}
+
+		event __cMIC_InMeterEventHandler __cMIC_Event.InMeter
+		{
+			add { this.add_InMeter(value); }
+			remove { this.remove_InMeter(value); }
+		}
+
+		event __cMIC_InBufferEventHandler __cMIC_Event.InBuffer
+		{
+			add { this.add_InBuffer(value); }
+			remove { this.remove_InBuffer(value); }
+		}
+
+		event __cMIC_ErrEventHandler __cMIC_Event.Err
+		{
+			add { this.add_Err(value); }
+			remove { this.remove_Err(value); }
+		}
+
+		/// <summary>
+		/// Unadvises every sink still held and releases the connection point. Failures are
+		/// swallowed, since this also runs from Dispose on a provider that may hold nothing.
+		/// </summary>
+		public void Finalize()
+		{
+			Monitor.Enter(this);
+			try
+			{
+				if (this.m_ConnectionPoint != null)
+				{
+					foreach (__cMIC_SinkHelper cMIC_SinkHelper in this.m_aEventSinkHelpers)
+					{
+						this.m_ConnectionPoint.Unadvise(cMIC_SinkHelper.m_dwCookie);
+					}
+					Marshal.ReleaseComObject(this.m_ConnectionPoint);
+				}
+			}
+			catch (Exception)
+			{
+			}
+			finally
+			{
+				Monitor.Exit(this);
+			}
+		}
 	}
 }

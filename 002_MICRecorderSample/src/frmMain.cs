@@ -247,6 +247,8 @@ namespace MIC_Recorder_Sample
 			this.axcMIC1.Size = new System.Drawing.Size(40, 40);
 			this.axcMIC1.TabIndex = 26;
 			this.axcMIC1.DoneRecord += new System.EventHandler(this.axcMIC1_DoneRecord);
+			this.axcMIC1.InMeter += new AxMIC_Recorder.__cMIC_InMeterEventHandler(this.axcMIC1_InMeter);
+			this.axcMIC1.Err += new AxMIC_Recorder.__cMIC_ErrEventHandler(this.axcMIC1_Err);
 			//
 			//frmMain
 			//
@@ -298,9 +300,7 @@ namespace MIC_Recorder_Sample
 
 		private string Now()
 		{
-			// "hh" is a 12-hour clock with no AM/PM marker, so morning and evening times look the
-			// same in the log.
-			return DateTime.Now.ToString("hh:mm:ss");
+			return DateTime.Now.ToString("HH:mm:ss");
 		}
 		private void cmdFileDetails_Click(System.Object sender, System.EventArgs e)
 		{
@@ -379,8 +379,8 @@ namespace MIC_Recorder_Sample
 
 			// Device indices run from 0 to count - 1. Each combo item is prefixed with its index,
 			// so SelectedIndex is passed straight to RecordStart as the input device number.
-			for (i = 0; i <= axcMIC1.NumOfWaveDevices(MIC_Recorder.InOut.InDevice) - 1; i++) {
-				axcMIC1.GetDetailsDevice(i, ref WaveDeviceDetails, MIC_Recorder.InOut.InDevice);
+			for (i = 0; i <= axcMIC1.NumOfWaveDevices(MIC_Recorder.InOut.WAVEIN) - 1; i++) {
+				axcMIC1.GetDetailsDevice(i, ref WaveDeviceDetails, MIC_Recorder.InOut.WAVEIN);
 				waveCapDetails =  WaveDeviceDetails.DeviceName + " - " + WaveDeviceDetails.DeviceFormat; 
 				cboDevices.Items.Add(i + " - " + waveCapDetails);
 			}
@@ -398,12 +398,14 @@ namespace MIC_Recorder_Sample
 		{
 			int ret = 0;
 
-			// These settings are applied only when the boxes are checked. A later unchecked run
-			// does not reset CutSilence, so the last enabled value remains on the control.
+			// CutSilence follows the box on every run; MeterIn is applied only when its box is
+			// checked, since the box's own handler turns it off.
 			if (chkCutSilence.Checked == true) { 
 				axcMIC1.CutSilence = true;
 				axcMIC1.CutSilenceVal = 20;
 				txtResults.Text = txtResults.Text + Now() + ": CutSilence=True, Val=20.\r\n";
+			} else {
+				axcMIC1.CutSilence = false;
 			}
 
 			if (chkMeterIn.Checked == true) {

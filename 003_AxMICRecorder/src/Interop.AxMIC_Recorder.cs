@@ -387,6 +387,32 @@ namespace AxMIC_Recorder
             }
         }
 
+        /// <summary>
+        /// Off Windows the base class creates no ActiveX control and throws NotSupportedException.
+        /// The control's class is then made from its ProgId, and the multicaster is advised on its
+        /// __cMIC connection point, which is what AttachInterfaces and CreateSink do on Windows.
+        /// </summary>
+        protected override void CreateHandle()
+        {
+            try
+            {
+                base.CreateHandle();
+            }
+            catch (System.NotSupportedException )
+            {
+                if ((this.ocx == null))
+                {
+                    this.ocx = ((MIC_Recorder._cMIC)(Microsoft.VisualBasic.Interaction.CreateObject("MIC_Recorder.cMIC", "")));
+                    this.eventMulticaster = new AxcMICEventMulticaster(this);
+                    System.Guid riid = typeof(MIC_Recorder.__cMIC).GUID;
+                    System.Runtime.InteropServices.UCOMIConnectionPoint connectionPoint;
+                    ((System.Runtime.InteropServices.UCOMIConnectionPointContainer)(this.ocx)).FindConnectionPoint(ref riid, out connectionPoint);
+                    int connectionCookie;
+                    connectionPoint.Advise(this.eventMulticaster, out connectionCookie);
+                }
+            }
+        }
+
         protected override void AttachInterfaces()
         {
             try

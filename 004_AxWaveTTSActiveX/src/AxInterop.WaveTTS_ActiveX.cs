@@ -194,7 +194,7 @@ namespace AxWaveTTS_ActiveX {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_Voice_Volume", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            return this.ocx.Voice_Volume;
+            return this.ocx.get_Voice_Volume();
         }
         
         /// <summary>
@@ -204,7 +204,7 @@ namespace AxWaveTTS_ActiveX {
             if ((this.ocx == null)) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("get_Voice_Rate", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            return this.ocx.Voice_Rate;
+            return this.ocx.get_Voice_Rate();
         }
         
         /// <summary>
@@ -291,6 +291,28 @@ namespace AxWaveTTS_ActiveX {
                 this.cookie.Disconnect();
             }
             catch (System.Exception ) {
+            }
+        }
+        
+        /// <summary>
+        /// Off Windows the base class creates no ActiveX control and throws NotSupportedException.
+        /// The control's class is then made from its ProgId, and the multicaster is advised on its
+        /// __cWaveTTS connection point, which is what AttachInterfaces and CreateSink do on Windows.
+        /// </summary>
+        protected override void CreateHandle() {
+            try {
+                base.CreateHandle();
+            }
+            catch (System.NotSupportedException ) {
+                if ((this.ocx == null)) {
+                    this.ocx = ((WaveTTS_ActiveX._cWaveTTS)(Microsoft.VisualBasic.Interaction.CreateObject("WaveTTS_ActiveX.cWaveTTS", "")));
+                    this.eventMulticaster = new AxcWaveTTSEventMulticaster(this);
+                    System.Guid tmpIID = typeof(WaveTTS_ActiveX.__cWaveTTS).GUID;
+                    System.Runtime.InteropServices.UCOMIConnectionPoint tmpConnectionPoint;
+                    ((System.Runtime.InteropServices.UCOMIConnectionPointContainer)(this.ocx)).FindConnectionPoint(ref tmpIID, out tmpConnectionPoint);
+                    int tmpCookie;
+                    tmpConnectionPoint.Advise(this.eventMulticaster, out tmpCookie);
+                }
             }
         }
         

@@ -339,6 +339,12 @@ namespace WAV_Player_Recorder
             finally{System.Threading.Monitor.Exit(this);}
         }
 
+        event __cWave_DonePlayEventHandler __cWave_Event.DonePlay { add { add_DonePlay(value); } remove { remove_DonePlay(value); } }
+        event __cWave_DoneRecordEventHandler __cWave_Event.DoneRecord { add { add_DoneRecord(value); } remove { remove_DoneRecord(value); } }
+        event __cWave_InMeterEventHandler __cWave_Event.InMeter { add { add_InMeter(value); } remove { remove_InMeter(value); } }
+        event __cWave_InBufferEventHandler __cWave_Event.InBuffer { add { add_InBuffer(value); } remove { remove_InBuffer(value); } }
+        event __cWave_ErrEventHandler __cWave_Event.Err { add { add_Err(value); } remove { remove_Err(value); } }
+
         /// <summary>
         /// The source object must implement UCOMIConnectionPointContainer, or this cast throws
         /// InvalidCastException. Nothing is connected until the first add call.
@@ -346,9 +352,9 @@ namespace WAV_Player_Recorder
         public __cWave_EventProvider(object pSourceClassInterface) { m_ConnectionPointContainer = (System.Runtime.InteropServices.UCOMIConnectionPointContainer) pSourceClassInterface; }
         public void Dispose() { typeof(object).GetMethod("Finalize", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(this, null); System.GC.SuppressFinalize(this); }
     }
-    [TypeLibType(((short)0x10)), ComVisible(false)]
+    [ComVisible(false)]
     public delegate void __cWave_DonePlayEventHandler();
-    [TypeLibType(((short)0x10)), ComVisible(false)]
+    [ComVisible(false)]
     public delegate void __cWave_DoneRecordEventHandler();
     [Guid("6256B337-BBA0-413D-A8CC-65DF7E6B3E1D")]
     [ComImport()]
@@ -543,14 +549,36 @@ namespace WAV_Player_Recorder
         [DispId(1610809404)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         bool IsPreScreen();
+        [DispId(1745027154)]
+        bool CutSilence { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] set; }
+        [DispId(1745027153)]
+        int CutSilenceVal { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] set; }
+        [DispId(1745027152)]
+        bool MeterIn { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] set; }
     }
+
+    [ComEventInterface(typeof(__cWave), typeof(__cWave_EventProvider))]
     [TypeLibType(((short)0x10))]
+    [ComVisible(false)]
+    public interface __cWave_Event
+    {
+        event __cWave_DonePlayEventHandler DonePlay;
+        event __cWave_DoneRecordEventHandler DoneRecord;
+        event __cWave_InMeterEventHandler InMeter;
+        event __cWave_InBufferEventHandler InBuffer;
+        event __cWave_ErrEventHandler Err;
+    }
+
+    [Guid("63FA5988-CD5F-458A-8BB1-84B74917378B")]
+    [CoClass(typeof(ISubclassClass))]
+    [ComImport()]
+    public interface ISubclass : _ISubclass
+    {
+    }
     [ComVisible(false)]
     public delegate void __cWave_ErrEventHandler([In, Out, MarshalAs(UnmanagedType.BStr)] ref string FunctionName, [In, Out] ref int ErrorNumber, [In, Out, MarshalAs(UnmanagedType.BStr)] ref string ErrorDecription);
-    [TypeLibType(((short)0x10))]
     [ComVisible(false)]
     public delegate void __cWave_InBufferEventHandler([In, Out] ref int pBytes, [In, Out] ref int nSize);
-    [TypeLibType(((short)0x10))]
     [ComVisible(false)]
     public delegate void __cWave_InMeterEventHandler([In, Out] ref short Meter);
 

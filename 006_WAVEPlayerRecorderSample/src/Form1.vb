@@ -117,6 +117,8 @@ Public Class Form1
             AxcWave1.CutSilence = True
             AxcWave1.CutSilenceVal = 20
             txtResults.Text = txtResults.Text & CStr(Now) & ": CutSilence=True, Val=20." & ControlChars.NewLine
+        Else
+            AxcWave1.CutSilence = False
         End If
 
         ' Re-applies the meter setting so it holds for this recording.

@@ -96,6 +96,25 @@ namespace WaveTTS_ActiveX
             [MarshalAs(UnmanagedType.BStr), In(), Out()] ref string sText, 
             [MarshalAs(UnmanagedType.BStr), In(), Out()] ref string sFileName, 
             [MarshalAs(UnmanagedType.Bool), In(), Out(), Optional()] ref bool bDoEvents);
+        
+        [DispId(1745027073)]
+        bool IsTTSPause {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
+            get;
+        }
+        
+        [DispId(1745027072)]
+        int IsTTSSpeaking {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
+            get;
+        }
+    }
+    
+    [ComImport()]
+    [Guid("837EF7E0-8947-415B-B5E1-2D8F846D2F32")]
+    [CoClass(typeof(cWaveTTSClass))]
+    public interface cWaveTTS : _cWaveTTS, __cWaveTTS_Event
+    {
     }
     
     /// <summary>
@@ -316,7 +335,6 @@ namespace WaveTTS_ActiveX
     /// component.
     /// </summary>
     [ComVisible(false)]
-    [TypeLibType(((short)(0x0010)))]
     public delegate void __cWaveTTS_ErrorEventHandler([In(), Out()] ref int lErrNum, [In(), Out(), MarshalAs(UnmanagedType.BStr)] ref string sErrDescription);
     
     /// <summary>
@@ -345,19 +363,15 @@ namespace WaveTTS_ActiveX
         event __cWaveTTS_FormatsEventHandler Formats;
     }
     
-    [TypeLibType(((short)(0x0010)))]
     [ComVisible(false)]
     public delegate void __cWaveTTS_FormatsEventHandler([In(), Out(), MarshalAs(UnmanagedType.BStr)] ref string sFormatName, [In(), Out()] ref int sFormatValue);
     
     [ComVisible(false)]
-    [TypeLibType(((short)(0x0010)))]
     public delegate void __cWaveTTS_DoneEventHandler();
     
     [ComVisible(false)]
-    [TypeLibType(((short)(0x0010)))]
     public delegate void __cWaveTTS_StartEventHandler();
     
-    [TypeLibType(((short)(0x0010)))]
     [ComVisible(false)]
     public delegate void __cWaveTTS_WordEventHandler([In(), Out()] ref int Position, [In(), Out()] ref int Length);
     
@@ -746,6 +760,86 @@ namespace WaveTTS_ActiveX
         {
             this.Finalize();
             GC.SuppressFinalize(this);
+        }
+    }
+    
+    public partial class cWaveTTSClass
+    {
+        
+        [DispId(1745027073)]
+        public virtual extern bool IsTTSPause {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
+            get;
+        }
+        
+        [DispId(1745027072)]
+        public virtual extern int IsTTSSpeaking {
+            [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
+            get;
+        }
+        
+        public virtual extern event __cWaveTTS_ErrorEventHandler Error;
+        
+        public virtual extern event __cWaveTTS_DoneEventHandler Done;
+        
+        public virtual extern event __cWaveTTS_StartEventHandler Start;
+        
+        public virtual extern event __cWaveTTS_WordEventHandler Word;
+        
+        public virtual extern event __cWaveTTS_FormatsEventHandler Formats;
+    }
+    
+    internal sealed partial class __cWaveTTS_EventProvider
+    {
+        
+        event __cWaveTTS_ErrorEventHandler __cWaveTTS_Event.Error {
+            add { this.add_Error(value); }
+            remove { this.remove_Error(value); }
+        }
+        
+        event __cWaveTTS_DoneEventHandler __cWaveTTS_Event.Done {
+            add { this.add_Done(value); }
+            remove { this.remove_Done(value); }
+        }
+        
+        event __cWaveTTS_StartEventHandler __cWaveTTS_Event.Start {
+            add { this.add_Start(value); }
+            remove { this.remove_Start(value); }
+        }
+        
+        event __cWaveTTS_WordEventHandler __cWaveTTS_Event.Word {
+            add { this.add_Word(value); }
+            remove { this.remove_Word(value); }
+        }
+        
+        event __cWaveTTS_FormatsEventHandler __cWaveTTS_Event.Formats {
+            add { this.add_Formats(value); }
+            remove { this.remove_Formats(value); }
+        }
+        
+        /// <summary>
+        /// Unadvises every helper still held and releases the connection point. Failures are
+        /// swallowed, since Dispose may run on a provider that holds nothing.
+        /// </summary>
+        public void Finalize()
+        {
+            lock(this)
+            {
+                try
+                {
+                    if ((this.m_ConnectionPoint != null))
+                    {
+                        foreach (__cWaveTTS_SinkHelper tmpSinkHelper in this.m_aEventSinkHelpers)
+                        {
+                            this.m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
+                        }
+                        System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    }
+                }
+                catch (System.Exception)
+                {
+                }
+            }
         }
     }
 }
