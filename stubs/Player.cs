@@ -8,10 +8,8 @@ namespace AudioStubs
     public sealed class Player
     {
         private readonly Action done;
-        private readonly object gate = new object();
+        private readonly Worker worker = new Worker();
         private readonly ManualResetEvent resume = new ManualResetEvent(true);
-        private Thread worker;
-        private ManualResetEvent stop;
         private long played, length;
         private int bytesPerSec;
 
@@ -23,13 +21,7 @@ namespace AudioStubs
 
         public bool IsPlaying
         {
-            get
-            {
-                lock (gate)
-                {
-                    return worker != null;
-                }
-            }
+            get { return worker.Busy; }
         }
 
         public bool IsPaused
@@ -42,13 +34,7 @@ namespace AudioStubs
         /// </summary>
         public int PositionSeconds
         {
-            get
-            {
-                lock (gate)
-                {
-                    return worker == null ? 0 : (int)(played / bytesPerSec);
-                }
-            }
+            get { return worker.Busy ? (int)(Interlocked.Read(ref played) / bytesPerSec) : 0; }
         }
 
         /// <summary>
@@ -56,48 +42,37 @@ namespace AudioStubs
         /// </summary>
         public int PositionSlider
         {
-            get
-            {
-                lock (gate)
-                {
-                    return worker == null || length == 0 ? 0 : (int)(played * 100 / length);
-                }
-            }
+            get { return worker.Busy && length > 0 ? (int)(Interlocked.Read(ref played) * 100 / length) : 0; }
         }
 
         public int Start(string fileName, int device, int bufferSize)
         {
-            lock (gate)
+            if (worker.Busy)
             {
-                if (worker != null)
-                {
-                    return SoundDevices.Allocated;
-                }
-                WaveReader reader = null;
-                OutputDevice output = null;
-                int code = bufferSize > 0 ? WaveReader.Open(fileName, out reader) : SoundDevices.BadParameter;
-                if (code == 0)
-                {
-                    code = OutputDevice.Open(device, reader.Format, out output);
-                }
-                if (code != 0)
-                {
-                    if (reader != null)
-                    {
-                        reader.Dispose();
-                    }
-                    return code;
-                }
-                byte[] buffer = new byte[Math.Max(reader.Format.nBlockAlign, bufferSize - bufferSize % reader.Format.nBlockAlign)];
-                ManualResetEvent stopped = stop = new ManualResetEvent(false);
-                played = 0;
-                length = reader.DataLength;
-                bytesPerSec = reader.Format.nAvgBytesPerSec;
-                resume.Set();
-                worker = new Thread(() => Play(reader, output, buffer, stopped)) { IsBackground = true };
-                worker.Start();
-                return 0;
+                return SoundDevices.Allocated;
             }
+            WaveReader reader = null;
+            OutputDevice output = null;
+            int code = bufferSize > 0 ? WaveReader.Open(fileName, out reader) : SoundDevices.BadParameter;
+            if (code == 0)
+            {
+                code = OutputDevice.Open(device, reader.Format, out output);
+            }
+            if (code != 0)
+            {
+                if (reader != null)
+                {
+                    reader.Dispose();
+                }
+                return code;
+            }
+            byte[] buffer = new byte[Math.Max(reader.Format.nBlockAlign, bufferSize - bufferSize % reader.Format.nBlockAlign)];
+            played = 0;
+            length = reader.DataLength;
+            bytesPerSec = reader.Format.nAvgBytesPerSec;
+            resume.Set();
+            worker.Run(stopped => Play(reader, output, buffer, stopped), done);
+            return 0;
         }
 
         private void Play(WaveReader reader, OutputDevice output, byte[] buffer, WaitHandle stopped)
@@ -110,11 +85,6 @@ namespace AudioStubs
             }
             reader.Dispose();
             output.Dispose();
-            lock (gate)
-            {
-                worker = null;
-            }
-            done();
         }
 
         /// <summary>
@@ -122,18 +92,7 @@ namespace AudioStubs
         /// </summary>
         public int Stop()
         {
-            Thread playing;
-            lock (gate)
-            {
-                playing = worker;
-                if (playing == null)
-                {
-                    return 0;
-                }
-                stop.Set();
-            }
-            playing.Join();
-            return 0;
+            return worker.Stop();
         }
 
         public int Pause()

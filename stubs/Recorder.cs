@@ -9,9 +9,7 @@ namespace AudioStubs
     {
         private readonly Action<short> meter;
         private readonly Action done;
-        private readonly object gate = new object();
-        private Thread worker;
-        private ManualResetEvent stop;
+        private readonly Worker worker = new Worker();
         private OutputDevice preScreen;
         private volatile bool paused;
 
@@ -28,13 +26,7 @@ namespace AudioStubs
 
         public bool IsRecording
         {
-            get
-            {
-                lock (gate)
-                {
-                    return worker != null;
-                }
-            }
+            get { return worker.Busy; }
         }
 
         public bool IsPaused
@@ -49,34 +41,29 @@ namespace AudioStubs
 
         public int Start(int device, string fileName, PcmFormat format, int bufferSize)
         {
-            lock (gate)
+            if (worker.Busy)
             {
-                if (worker != null)
-                {
-                    return SoundDevices.Allocated;
-                }
-                InputDevice input;
-                WaveWriter file = null;
-                int code = InputDevice.Open(device, format, out input);
-                if (code == 0)
-                {
-                    code = bufferSize > 0 ? WaveWriter.Create(fileName, format, out file) : SoundDevices.BadParameter;
-                }
-                if (code != 0)
-                {
-                    if (input != null)
-                    {
-                        input.Dispose();
-                    }
-                    return code;
-                }
-                byte[] buffer = new byte[Math.Max(format.nBlockAlign, bufferSize - bufferSize % format.nBlockAlign)];
-                ManualResetEvent stopped = stop = new ManualResetEvent(false);
-                paused = false;
-                worker = new Thread(() => Record(input, file, buffer, format, stopped)) { IsBackground = true };
-                worker.Start();
-                return 0;
+                return SoundDevices.Allocated;
             }
+            InputDevice input;
+            WaveWriter file = null;
+            int code = InputDevice.Open(device, format, out input);
+            if (code == 0)
+            {
+                code = bufferSize > 0 ? WaveWriter.Create(fileName, format, out file) : SoundDevices.BadParameter;
+            }
+            if (code != 0)
+            {
+                if (input != null)
+                {
+                    input.Dispose();
+                }
+                return code;
+            }
+            byte[] buffer = new byte[Math.Max(format.nBlockAlign, bufferSize - bufferSize % format.nBlockAlign)];
+            paused = false;
+            worker.Run(stopped => Record(input, file, buffer, format, stopped), done);
+            return 0;
         }
 
         private void Record(InputDevice input, WaveWriter file, byte[] buffer, PcmFormat format, WaitHandle stopped)
@@ -110,7 +97,6 @@ namespace AudioStubs
             }
             file.Dispose();
             input.Dispose();
-            done();
         }
 
         /// <summary>
@@ -118,22 +104,7 @@ namespace AudioStubs
         /// </summary>
         public int Stop()
         {
-            Thread recording;
-            lock (gate)
-            {
-                recording = worker;
-                if (recording == null)
-                {
-                    return 0;
-                }
-                stop.Set();
-            }
-            recording.Join();
-            lock (gate)
-            {
-                worker = null;
-            }
-            return 0;
+            return worker.Stop();
         }
 
         public int Pause()

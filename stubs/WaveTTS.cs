@@ -17,10 +17,8 @@ namespace AudioStubs
     {
         public const string VoiceName = "Stand-in tone voice";
         private static readonly PcmFormat Format = PcmFormat.Pcm(22050, 1, 16);
-        private readonly object gate = new object();
+        private readonly Worker worker = new Worker();
         private readonly ManualResetEvent resume = new ManualResetEvent(true);
-        private Thread worker;
-        private ManualResetEvent stop;
         private int rate, volume = 100;
 
         protected override void OnError(string function, int code, string text)
@@ -102,13 +100,7 @@ namespace AudioStubs
 
         public int IsTTSSpeaking
         {
-            get
-            {
-                lock (gate)
-                {
-                    return worker == null ? 0 : 1;
-                }
-            }
+            get { return worker.Busy ? 1 : 0; }
         }
 
         /// <summary>
@@ -116,41 +108,32 @@ namespace AudioStubs
         /// </summary>
         public int Speak(ref string sText)
         {
-            lock (gate)
+            OutputDevice output = null;
+            int code = worker.Busy ? SoundDevices.Allocated : OutputDevice.Open(-1, Format, out output);
+            if (code != 0)
             {
-                OutputDevice output = null;
-                int code = worker != null ? SoundDevices.Allocated : OutputDevice.Open(-1, Format, out output);
-                if (code != 0)
-                {
-                    return Check("Speak", code);
-                }
-                string text = sText;
-                ManualResetEvent stopped = stop = new ManualResetEvent(false);
-                WaitHandle[] speaking = { stopped, resume };
-                resume.Set();
-                worker = new Thread(() =>
-                {
-                    Say(text, () => WaitHandle.WaitAny(speaking) == 1, samples =>
-                    {
-                        for (int offset = 0; offset < samples.Length; offset += Format.nAvgBytesPerSec / 20)
-                        {
-                            if (WaitHandle.WaitAny(speaking) == 0 || !output.Write(samples, offset, Math.Min(Format.nAvgBytesPerSec / 20, samples.Length - offset), stopped))
-                            {
-                                return false;
-                            }
-                        }
-                        return true;
-                    });
-                    output.Dispose();
-                    lock (gate)
-                    {
-                        worker = null;
-                    }
-                    Raise(sink => sink.Done());
-                }) { IsBackground = true };
-                worker.Start();
-                return 0;
+                return Check("Speak", code);
             }
+            string text = sText;
+            int chunk = Format.nSamplesPerSec / 20 * Format.nBlockAlign;
+            resume.Set();
+            worker.Run(stopped =>
+            {
+                WaitHandle[] speaking = { stopped, resume };
+                Say(text, () => WaitHandle.WaitAny(speaking) == 1, samples =>
+                {
+                    for (int offset = 0; offset < samples.Length; offset += chunk)
+                    {
+                        if (WaitHandle.WaitAny(speaking) == 0 || !output.Write(samples, offset, Math.Min(chunk, samples.Length - offset), stopped))
+                        {
+                            return false;
+                        }
+                    }
+                    return true;
+                });
+                output.Dispose();
+            }, () => Raise(sink => sink.Done()));
+            return 0;
         }
 
         /// <summary>
@@ -158,18 +141,7 @@ namespace AudioStubs
         /// </summary>
         public int SpeakStop()
         {
-            Thread speaking;
-            lock (gate)
-            {
-                speaking = worker;
-                if (speaking == null)
-                {
-                    return 0;
-                }
-                stop.Set();
-            }
-            speaking.Join();
-            return 0;
+            return worker.Stop();
         }
 
         public int SpeakPause(ref bool bVal)

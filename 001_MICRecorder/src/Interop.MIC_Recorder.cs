@@ -722,7 +722,7 @@ namespace MIC_Recorder
 
 		/// <summary>
 		/// Unadvises every sink still held and releases the connection point. Failures are
-		/// swallowed, since this also runs from Dispose on a provider that may hold nothing.
+		/// swallowed: the provider is being torn down either way.
 		/// </summary>
 		public void Finalize()
 		{

@@ -819,7 +819,7 @@ namespace WaveTTS_ActiveX
         
         /// <summary>
         /// Unadvises every helper still held and releases the connection point. Failures are
-        /// swallowed, since Dispose may run on a provider that holds nothing.
+        /// swallowed: the provider is being torn down either way.
         /// </summary>
         public void Finalize()
         {
