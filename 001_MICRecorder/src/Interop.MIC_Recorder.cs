@@ -181,8 +181,8 @@ namespace MIC_Recorder
 			try
 			{
 				// If every handler has been removed, or none was ever added, m_aEventSinkHelpers
-				// is null here and reading Count throws.
-				int count = this.m_aEventSinkHelpers.Count;
+				// is null here and there is nothing to remove.
+				int count = (this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count;
 				if (0 < count)
 				{
 					// Only the first helper whose delegate equals value is removed, so a handler
@@ -245,7 +245,7 @@ namespace MIC_Recorder
 			Monitor.Enter(this);
 			try
 			{
-				int count = this.m_aEventSinkHelpers.Count;
+				int count = (this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count;
 				if (0 < count)
 				{
 					for (int i = 0; i < count; i++)
@@ -299,7 +299,7 @@ namespace MIC_Recorder
 			Monitor.Enter(this);
 			try
 			{
-				int count = this.m_aEventSinkHelpers.Count;
+				int count = (this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count;
 				if (0 < count)
 				{
 					for (int i = 0; i < count; i++)
@@ -353,7 +353,7 @@ namespace MIC_Recorder
 			Monitor.Enter(this);
 			try
 			{
-				int count = this.m_aEventSinkHelpers.Count;
+				int count = (this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count;
 				if (0 < count)
 				{
 					for (int i = 0; i < count; i++)

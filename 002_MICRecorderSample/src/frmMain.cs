@@ -312,22 +312,25 @@ namespace MIC_Recorder_Sample
 					int errorNum = 0;
 					MIC_Recorder.WaveFileDetails wfd = new MIC_Recorder.WaveFileDetails();
 
-					// The returned error number is never checked, so wfd may hold default values
-					// if the read fails.
+					// A nonzero return is an error code; wfd then holds no details to show.
 					errorNum = axcMIC1.GetDetailsWaveFile(txtAudioFile.Text, ref wfd);
+					if (errorNum != 0) {
+						txtResults.Text = txtResults.Text + Now() + ": Error GetDetailsWaveFile ." + axcMIC1.WaveInErrText(errorNum) + "\r\n";
+						return;
+					}
 
-					txtResults.Text = txtResults.Text + Now() + ":\n";
-					txtResults.Text = txtResults.Text + "FileName: " + wfd.FileName + "\n";
-					txtResults.Text = txtResults.Text + "FilePath: " + wfd.FilePath + "\n";
-					txtResults.Text = txtResults.Text + "FileLen: " + mFile.Length.ToString() + "\n";
-					txtResults.Text = txtResults.Text + "SecondsLength: " + wfd.SecondsLength + "\n";
-					txtResults.Text = txtResults.Text + "cbSize: " + wfd.cbSize + "\n";
-					txtResults.Text = txtResults.Text + "wFormatTag: " + wfd.wFormatTag + "\n";
-					txtResults.Text = txtResults.Text + "nAvgBytesPerSec: " + wfd.nAvgBytesPerSec + "\n";
-					txtResults.Text = txtResults.Text + "nBlockAlign: " + wfd.nBlockAlign + "\n";
-					txtResults.Text = txtResults.Text + "nChannels: " + wfd.nChannels + "\n";
-					txtResults.Text = txtResults.Text + "nSamplesPerSec: " + wfd.nSamplesPerSec + "\n";
-					txtResults.Text = txtResults.Text + "wBitsPerSample: " + wfd.wBitsPerSample + "\n";
+					txtResults.Text = txtResults.Text + Now() + ":\r\n";
+					txtResults.Text = txtResults.Text + "FileName: " + wfd.FileName + "\r\n";
+					txtResults.Text = txtResults.Text + "FilePath: " + wfd.FilePath + "\r\n";
+					txtResults.Text = txtResults.Text + "FileLen: " + mFile.Length.ToString() + "\r\n";
+					txtResults.Text = txtResults.Text + "SecondsLength: " + wfd.SecondsLength + "\r\n";
+					txtResults.Text = txtResults.Text + "cbSize: " + wfd.cbSize + "\r\n";
+					txtResults.Text = txtResults.Text + "wFormatTag: " + wfd.wFormatTag + "\r\n";
+					txtResults.Text = txtResults.Text + "nAvgBytesPerSec: " + wfd.nAvgBytesPerSec + "\r\n";
+					txtResults.Text = txtResults.Text + "nBlockAlign: " + wfd.nBlockAlign + "\r\n";
+					txtResults.Text = txtResults.Text + "nChannels: " + wfd.nChannels + "\r\n";
+					txtResults.Text = txtResults.Text + "nSamplesPerSec: " + wfd.nSamplesPerSec + "\r\n";
+					txtResults.Text = txtResults.Text + "wBitsPerSample: " + wfd.wBitsPerSample + "\r\n";
 				} else {
 					MessageBox.Show("The audio file " + txtAudioFile.Text + " doesn't exists");
 				}

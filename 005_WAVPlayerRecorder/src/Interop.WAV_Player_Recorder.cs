@@ -127,7 +127,7 @@ namespace WAV_Player_Recorder
             {
                 // The count is read once. The loop breaks right after RemoveAt, so the stale count
                 // never indexes past the shrunken list.
-                int nCount = m_aEventSinkHelpers.Count;
+                int nCount = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nCount; i++)
                 {
                     __cWave_SinkHelper helper = (__cWave_SinkHelper) m_aEventSinkHelpers[i];
@@ -182,7 +182,7 @@ namespace WAV_Player_Recorder
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nCount = m_aEventSinkHelpers.Count;
+                int nCount = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nCount; i++)
                 {
                     __cWave_SinkHelper helper = (__cWave_SinkHelper) m_aEventSinkHelpers[i];
@@ -227,7 +227,7 @@ namespace WAV_Player_Recorder
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nCount = m_aEventSinkHelpers.Count;
+                int nCount = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nCount; i++)
                 {
                     __cWave_SinkHelper helper = (__cWave_SinkHelper) m_aEventSinkHelpers[i];
@@ -272,7 +272,7 @@ namespace WAV_Player_Recorder
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nCount = m_aEventSinkHelpers.Count;
+                int nCount = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nCount; i++)
                 {
                     __cWave_SinkHelper helper = (__cWave_SinkHelper) m_aEventSinkHelpers[i];
@@ -317,7 +317,7 @@ namespace WAV_Player_Recorder
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nCount = m_aEventSinkHelpers.Count;
+                int nCount = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nCount; i++)
                 {
                     __cWave_SinkHelper helper = (__cWave_SinkHelper) m_aEventSinkHelpers[i];

@@ -32,9 +32,10 @@ Public Class Form1
         'initialise the control
         AxcWave1.Init("Trial Mode.")
 
-        ' The handler is attached once; the timer starts disabled and only a successful PlayStart
-        ' enables it.
+        ' The handler is attached once and runs on the form's thread; the timer starts disabled
+        ' and only a successful PlayStart enables it.
         AddHandler tmSlider.Elapsed, AddressOf Me.TimerFired
+        tmSlider.SynchronizingObject = Me
 
         ' Tag 1 is plain PCM, and cbSize 0 below means no extra format bytes follow.
         WaveFormat_PCM.wFormatTag = 1
@@ -66,6 +67,7 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        tmSlider.Dispose()
         AxcWave1.DeInit()
     End Sub
 
@@ -74,11 +76,15 @@ Public Class Form1
         Dim wf As WaveFileDetails
 
         Err = AxcWave1.GetDetailsWaveFile(txtAudioFile.Text, wf)
+        If Err Then
+            txtResults.Text = txtResults.Text & CStr(Now) & ": Error GetDetailsWaveFile ." & AxcWave1.WaveOutErrText(CInt(Err)) & ControlChars.NewLine
+            Exit Sub
+        End If
 
         txtResults.Text = txtResults.Text & CStr(Now) & ":" & ControlChars.NewLine
         txtResults.Text = txtResults.Text & "FileName: " & wf.FileName & ControlChars.NewLine
         txtResults.Text = txtResults.Text & "FilePath: " & wf.FilePath & ControlChars.NewLine
-        ' FileLen reads the size from disk, so a path that does not exist throws here.
+        ' FileLen reads the size from disk, of the file that the control has just read.
         txtResults.Text = txtResults.Text & "FileLen: " & FileLen(txtAudioFile.Text) & ControlChars.NewLine
         txtResults.Text = txtResults.Text & "SecondsLength: " & CStr(wf.SecondsLength) & ControlChars.NewLine
         txtResults.Text = txtResults.Text & "cbSize: " & CInt(wf.cbSize) & ControlChars.NewLine

@@ -540,7 +540,7 @@ namespace WaveTTS_ActiveX
                 int tmpCount;
                 // tmpCount is taken before RemoveAt, so a value of 1 or less below means the list
                 // has just become empty.
-                tmpCount = this.m_aEventSinkHelpers.Count;
+                tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1))
                 {
                     __cWaveTTS_SinkHelper tmpSinkHelper = ((__cWaveTTS_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
@@ -589,7 +589,7 @@ namespace WaveTTS_ActiveX
             {
                 int tmpIndex;
                 int tmpCount;
-                tmpCount = this.m_aEventSinkHelpers.Count;
+                tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1))
                 {
                     __cWaveTTS_SinkHelper tmpSinkHelper = ((__cWaveTTS_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
@@ -633,7 +633,7 @@ namespace WaveTTS_ActiveX
             {
                 int tmpIndex;
                 int tmpCount;
-                tmpCount = this.m_aEventSinkHelpers.Count;
+                tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1))
                 {
                     __cWaveTTS_SinkHelper tmpSinkHelper = ((__cWaveTTS_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
@@ -677,7 +677,7 @@ namespace WaveTTS_ActiveX
             {
                 int tmpIndex;
                 int tmpCount;
-                tmpCount = this.m_aEventSinkHelpers.Count;
+                tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1))
                 {
                     __cWaveTTS_SinkHelper tmpSinkHelper = ((__cWaveTTS_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));
@@ -721,7 +721,7 @@ namespace WaveTTS_ActiveX
             {
                 int tmpIndex;
                 int tmpCount;
-                tmpCount = this.m_aEventSinkHelpers.Count;
+                tmpCount = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                 for (tmpIndex = 0; (tmpIndex < tmpCount); tmpIndex = (tmpIndex + 1))
                 {
                     __cWaveTTS_SinkHelper tmpSinkHelper = ((__cWaveTTS_SinkHelper)(this.m_aEventSinkHelpers[tmpIndex]));

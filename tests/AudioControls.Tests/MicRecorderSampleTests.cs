@@ -136,7 +136,7 @@ namespace AudioControls.Tests
             form.cmdFileDetails.PerformClick();
             foreach (string line in new[] { "FileName: " + Path.GetFileName(tone), "FilePath: " + Path.GetDirectoryName(tone), "FileLen: 32044", "SecondsLength: 2", "nSamplesPerSec: 8000", "nChannels: 1", "wBitsPerSample: 16", "nBlockAlign: 2", "nAvgBytesPerSec: 16000", "wFormatTag: 1" })
             {
-                Assert.Contains(line + "\n", Log);
+                Assert.Contains(line + "\r\n", Log);
             }
         }
 
@@ -174,7 +174,8 @@ namespace AudioControls.Tests
             form.txtAudioFile.Text = text;
             form.cmdFileDetails.PerformClick();
             Assert.StartsWith(AudioStubs.SoundDevices.ErrorText(AudioStubs.SoundDevices.FileError) + " (1000)", Log);
-            Assert.Contains("SecondsLength: 0\n", Log);
+            Assert.EndsWith(": Error GetDetailsWaveFile ." + AudioStubs.SoundDevices.ErrorText(AudioStubs.SoundDevices.FileError) + "\r\n", Log);
+            Assert.DoesNotContain("SecondsLength", Log);
         }
 
         /// <summary>

@@ -132,6 +132,8 @@ namespace AudioControls.Tests
             __cWaveTTS_Event provider = new __cWaveTTS_EventProvider(control);
             int words = 0;
             WaveTTS_ActiveX.__cWaveTTS_WordEventHandler onWord = (ref int position, ref int length) => words++;
+            // Removing a handler that was never added changes nothing.
+            provider.Word -= onWord;
             provider.Word += onWord;
             provider.Done += () => { };
             string text = "two words", file = Wave.TempFile();

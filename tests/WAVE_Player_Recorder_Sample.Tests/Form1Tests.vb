@@ -109,7 +109,8 @@ Public Class Form1Tests
     <Fact>
     Public Sub PlayPlaysTheFileToItsEnd()
         Dim tone As String = Wave.Tone(2), played As String = Wave.TempFile()
-        Dim sliders As New List(Of Integer), positions As New List(Of String)
+        Dim sliders As New List(Of Integer), positions As New List(Of String), threads As New List(Of Integer)
+        AddHandler window.cSlider1.ValueChanged, Sub() threads.Add(Threading.Thread.CurrentThread.ManagedThreadId)
         Environment.SetEnvironmentVariable("WAVE_OUT_FILE", played)
         Play(tone)
         Assert.False(window.cmdFileDetails.Enabled)
@@ -121,6 +122,8 @@ Public Class Form1Tests
                                    End Function, 8000))
         Assert.Contains(sliders, Function(value) value > 20 AndAlso value < 80)
         Assert.Contains("0:00:01", positions)
+        ' The slider timer updates the form on the form's own thread.
+        Assert.All(threads, Sub(id) Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, id))
         Assert.Equal(Wave.Read(tone).Samples, Wave.Read(played).Samples)
         Assert.True(window.cmdFileDetails.Enabled)
     End Sub
