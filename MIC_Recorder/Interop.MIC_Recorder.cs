@@ -9,7 +9,7 @@ namespace MIC_Recorder
 	/// Dispatch-only source interface. The component calls these members through the DispIds 1 to
 	/// 4, so those numbers must not change.
 	/// </summary>
-	[ComImport, TypeLibType(4240), InterfaceType(2), Guid("ED5D498A-B305-45AA-8C6A-ED340A748E2D")]
+	[ComImport, TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("ED5D498A-B305-45AA-8C6A-ED340A748E2D")]
 	public interface __cMIC
 	{
 		[MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig), DispId(1)]
@@ -504,7 +504,7 @@ namespace MIC_Recorder
 		WAVE_FORMAT_PCM = 1
 	}
 
-	[TypeLibType(4304), Guid("D8E8D147-104C-40DA-AE92-4263F4205C6C")]
+	[TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable), Guid("D8E8D147-104C-40DA-AE92-4263F4205C6C")]
 	[ComImport]
 	public interface _ISubclass
 	{
@@ -600,7 +600,7 @@ namespace MIC_Recorder
 		public virtual extern event __cMIC_ErrEventHandler Err;
 	}
 
-	[Guid("8BC89CD4-806E-494E-86F6-F7D129DE51C4"), ComImport, TypeLibType(4304)]
+	[Guid("8BC89CD4-806E-494E-86F6-F7D129DE51C4"), ComImport, TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
 	public interface _cMIC
 	{
 		/// <summary>
@@ -682,7 +682,7 @@ namespace MIC_Recorder
 	{
 	}
 
-	[ComEventInterface(typeof(__cMIC), typeof(__cMIC_EventProvider)), ComVisible(false), TypeLibType(16)]
+	[ComEventInterface(typeof(__cMIC), typeof(__cMIC_EventProvider)), ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
 	public interface __cMIC_Event
 	{
 		event __cMIC_DoneRecordEventHandler DoneRecord;

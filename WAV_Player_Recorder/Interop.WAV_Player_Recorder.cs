@@ -91,7 +91,7 @@ namespace WAV_Player_Recorder
             // that the sink helper implements, or the lookup fails and no event ever arrives.
             System.Guid iid = new System.Guid(new byte[] {0x16,0x3A,0x66,0xCA,0xAF,0x0A,0x7D,0x4C,0x9A,0x3F,0xC5,0x67,0xBC,0x8C,0x30,0xC7});
             m_ConnectionPointContainer.FindConnectionPoint(ref iid, out tmp);
-            m_ConnectionPoint = (System.Runtime.InteropServices.UCOMIConnectionPoint)tmp;
+            m_ConnectionPoint = tmp;
 
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
@@ -358,7 +358,7 @@ namespace WAV_Player_Recorder
     public delegate void __cWave_DoneRecordEventHandler();
     [Guid("6256B337-BBA0-413D-A8CC-65DF7E6B3E1D")]
     [ComImport()]
-    [ClassInterface(((short)(0x0)))]
+    [ClassInterface(ClassInterfaceType.None)]
     public class ISubclassClass : _ISubclass, ISubclass
     {
         [DispId(1610809344)]
@@ -390,7 +390,7 @@ namespace WAV_Player_Recorder
     }
 
     [Guid("63FA5988-CD5F-458A-8BB1-84B74917378B")]
-    [TypeLibType(((short)(0x10d0 /*FHidden | FDual | FNonExtensible | FDispatchable*/)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [ComImport()]
     public interface _ISubclass
     {
@@ -407,8 +407,8 @@ namespace WAV_Player_Recorder
     /// </summary>
     [Guid("CA663A16-0AAF-4C7D-9A3F-C567BC8C30C7")]
     [ComImport()]
-    [InterfaceType(((short)2))]
-    [TypeLibType(((short)(0x10 | 0x80 | 0x1000)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     public interface __cWave
     {
         [DispId(1)]
@@ -435,7 +435,7 @@ namespace WAV_Player_Recorder
 
     [Guid("15C2342B-89CB-4901-86CC-6BDADF9E62A6")]
     [ComImport()]
-    [TypeLibType(((short)(0x10d0 /*FHidden | FDual | FNonExtensible | FDispatchable*/)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     public interface _cWave
     {
         [DispId(1610809350)]
@@ -558,7 +558,7 @@ namespace WAV_Player_Recorder
     }
 
     [ComEventInterface(typeof(__cWave), typeof(__cWave_EventProvider))]
-    [TypeLibType(((short)0x10))]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public interface __cWave_Event
     {

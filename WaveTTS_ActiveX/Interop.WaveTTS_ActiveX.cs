@@ -15,9 +15,9 @@ namespace WaveTTS_ActiveX
     /// </summary>
     [ComImport()]
     [ComConversionLoss()]
-    [InterfaceType(((short)(2)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [Guid("837EF7E0-8947-415B-B5E1-2D8F846D2F32")]
-    [TypeLibType(((short)(4304)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     public interface _cWaveTTS
     {
         
@@ -123,8 +123,8 @@ namespace WaveTTS_ActiveX
     /// </summary>
     [ComImport()]
     [Guid("A36F7D91-CF3E-4C78-810C-A2BD4F6C837B")]
-    [InterfaceType(((short)(2)))]
-    [TypeLibType(((short)(4240)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     public interface __cWaveTTS
     {
         
@@ -154,7 +154,7 @@ namespace WaveTTS_ActiveX
     }
     
     [ComImport()]
-    [TypeLibType(((short)(32)))]
+    [TypeLibType(TypeLibTypeFlags.FControl)]
     [Guid("DD601830-73C2-47DD-811D-7BC62F9A4F7F")]
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces("WaveTTS_ActiveX.__cWaveTTS\0\0")]
@@ -342,7 +342,7 @@ namespace WaveTTS_ActiveX
     /// which sets up the COM connection point on first use.
     /// </summary>
     [ComEventInterface(typeof(__cWaveTTS), typeof(__cWaveTTS_EventProvider))]
-    [TypeLibType(((short)(0x0010)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public interface __cWaveTTS_Event
     {
