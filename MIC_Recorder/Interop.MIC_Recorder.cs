@@ -67,29 +67,29 @@ namespace MIC_Recorder
 			}
 		}
 
-		public void InMeter(ref short a)
+		public void InMeter(ref short Meter)
 		{
 			if (m_InMeterDelegate != null)
 			{
-				m_InMeterDelegate(ref a);
+				m_InMeterDelegate(ref Meter);
 				return;
 			}
 		}
 
-		public void InBuffer(ref int a, ref int b)
+		public void InBuffer(ref int pBytes, ref int nSize)
 		{
 			if (m_InBufferDelegate != null)
 			{
-				m_InBufferDelegate(ref a, ref b);
+				m_InBufferDelegate(ref pBytes, ref nSize);
 				return;
 			}
 		}
 
-		public void Err(ref string a, ref int b, ref string c)
+		public void Err(ref string FunctionName, ref int ErrorNumber, ref string ErrorDecription)
 		{
 			if (m_ErrDelegate != null)
 			{
-				m_ErrDelegate(ref a, ref b, ref c);
+				m_ErrDelegate(ref FunctionName, ref ErrorNumber, ref ErrorDecription);
 				return;
 			}
 		}

@@ -61,7 +61,7 @@ namespace WaveTTS_ActiveX
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [DispId(1745027079)]
-        void set_Voice_Rate([In(), Out()] ref int p0);
+        void set_Voice_Rate([In(), Out()] ref int Rate);
         
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [DispId(1745027078)]
@@ -69,7 +69,7 @@ namespace WaveTTS_ActiveX
         
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [DispId(1745027078)]
-        void set_Voice_Volume([In(), Out()] ref int p0);
+        void set_Voice_Volume([In(), Out()] ref int Volume);
         
         /// <summary>
         /// sText is passed by reference as a BSTR. The caller's string may be replaced with
@@ -193,7 +193,7 @@ namespace WaveTTS_ActiveX
         
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [DispId(1745027079)]
-        public virtual extern void set_Voice_Rate([In(), Out()] ref int p0);
+        public virtual extern void set_Voice_Rate([In(), Out()] ref int Rate);
         
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [DispId(1745027078)]
@@ -201,7 +201,7 @@ namespace WaveTTS_ActiveX
         
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [DispId(1745027078)]
-        public virtual extern void set_Voice_Volume([In(), Out()] ref int p0);
+        public virtual extern void set_Voice_Volume([In(), Out()] ref int Volume);
         
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         [DispId(1610809358)]

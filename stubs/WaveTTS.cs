@@ -75,9 +75,9 @@ namespace AudioStubs
         /// <summary>
         /// The rate runs from -10 to 10; a value past either end is held at it and written back.
         /// </summary>
-        public void set_Voice_Rate(ref int p0)
+        public void set_Voice_Rate(ref int Rate)
         {
-            rate = p0 = Math.Max(-10, Math.Min(10, p0));
+            rate = Rate = Math.Max(-10, Math.Min(10, Rate));
         }
 
         public int get_Voice_Volume()
@@ -88,9 +88,9 @@ namespace AudioStubs
         /// <summary>
         /// The volume runs from 0 to 100; a value past either end is held at it and written back.
         /// </summary>
-        public void set_Voice_Volume(ref int p0)
+        public void set_Voice_Volume(ref int Volume)
         {
-            volume = p0 = Math.Max(0, Math.Min(100, p0));
+            volume = Volume = Math.Max(0, Math.Min(100, Volume));
         }
 
         public bool IsTTSPause
