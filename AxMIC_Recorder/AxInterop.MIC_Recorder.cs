@@ -317,8 +317,7 @@ namespace AxMIC_Recorder
                     System.Reflection.Missing.Value};
             System.Type targ = typeof(MIC_Recorder._cMIC);
             MethodInfo methInfo = targ.GetMethod("Init");
-            int result = ((int)(methInfo.Invoke(this.ocx, args)));
-            return result;
+            return ((int)(methInfo.Invoke(this.ocx, args)));
         }
 
         public virtual int Init(string sKey)

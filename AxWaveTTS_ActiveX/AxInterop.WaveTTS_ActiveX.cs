@@ -132,15 +132,13 @@ namespace AxWaveTTS_ActiveX {
                     sText,
                     sFileName,
                     System.Reflection.Missing.Value};
-            object[] varArray = paramsArray;
             System.Type targetType = typeof(WaveTTS_ActiveX._cWaveTTS);
             System.Reflection.MethodInfo bindResult = targetType.GetMethod("SpeakToWaveFile");
-            int returnValue = ((int)(bindResult.Invoke(this.ocx, varArray)));
-            // Invoke writes by-ref results back into varArray, so the control's changes to sText
-            // and sFileName are copied out of the array. Reading paramsArray gives the same
-            // values, because both names refer to one array.
-            sText = ((string)(varArray[0]));
-            sFileName = ((string)(varArray[1]));
+            int returnValue = ((int)(bindResult.Invoke(this.ocx, paramsArray)));
+            // Invoke writes by-ref results back into paramsArray, so the control's changes to
+            // sText and sFileName are copied out of the array.
+            sText = ((string)(paramsArray[0]));
+            sFileName = ((string)(paramsArray[1]));
             return returnValue;
         }
         
@@ -159,11 +157,9 @@ namespace AxWaveTTS_ActiveX {
             // pause state itself. To set it explicitly, pass it through SpeakPause(ref bool).
             object[] paramsArray = new object[] {
                     System.Reflection.Missing.Value};
-            object[] varArray = paramsArray;
             System.Type targetType = typeof(WaveTTS_ActiveX._cWaveTTS);
             System.Reflection.MethodInfo bindResult = targetType.GetMethod("SpeakPause");
-            int returnValue = ((int)(bindResult.Invoke(this.ocx, varArray)));
-            return returnValue;
+            return ((int)(bindResult.Invoke(this.ocx, paramsArray)));
         }
         
         public virtual int SpeakPause(ref bool bVal) {
@@ -255,11 +251,9 @@ namespace AxWaveTTS_ActiveX {
             // no key were given, unlike Init(string) with any value, including an empty one.
             object[] paramsArray = new object[] {
                     System.Reflection.Missing.Value};
-            object[] varArray = paramsArray;
             System.Type targetType = typeof(WaveTTS_ActiveX._cWaveTTS);
             System.Reflection.MethodInfo bindResult = targetType.GetMethod("Init");
-            int returnValue = ((int)(bindResult.Invoke(this.ocx, varArray)));
-            return returnValue;
+            return ((int)(bindResult.Invoke(this.ocx, paramsArray)));
         }
         
         public virtual int Init(string sKey) {
