@@ -362,10 +362,10 @@ namespace MIC_Recorder_Sample
 
 			axcMIC1.Init("Trial Mode.");
 
-			// Format tag 1 with cbSize 0 describes plain PCM with no extra format bytes. This
+			// The PCM tag with cbSize 0 describes plain PCM with no extra format bytes. This
 			// format is used both for recording and for the monitoring output, so changing it
 			// changes both.
-			WaveFormat_PCM.wFormatTag = 1;
+			WaveFormat_PCM.wFormatTag = (short)MIC_Recorder.WaveTags.WAVE_FORMAT_PCM;
 			WaveFormat_PCM.nChannels = 1;
 			WaveFormat_PCM.wBitsPerSample = 16;
 			WaveFormat_PCM.nSamplesPerSec = 8000;
@@ -417,8 +417,6 @@ namespace MIC_Recorder_Sample
 			}
 
 			int output = 0;
-
-			output = 0;
 
 			// The monitoring output is opened or closed to match the checkbox before recording
 			// starts, so its state also applies when the box was changed beforehand.

@@ -24,7 +24,6 @@ Public Class Form1
     ''' Init runs before any other call on the control; DeInit in Form1_Closing pairs with it.
     ''' </summary>
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim x As Long = 0
         Dim y As Long
         Dim DevDetails As New WaveDeviceDetails
         Dim res As String
@@ -37,8 +36,8 @@ Public Class Form1
         AddHandler tmSlider.Elapsed, AddressOf Me.TimerFired
         tmSlider.SynchronizingObject = Me
 
-        ' Tag 1 is plain PCM, and cbSize 0 below means no extra format bytes follow.
-        WaveFormat_PCM.wFormatTag = 1
+        ' Plain PCM; cbSize 0 below means no extra format bytes follow.
+        WaveFormat_PCM.wFormatTag = WaveTags.WAVE_FORMAT_PCM
         WaveFormat_PCM.nChannels = 1
         WaveFormat_PCM.wBitsPerSample = 16
         WaveFormat_PCM.nSamplesPerSec = 8000
@@ -51,7 +50,7 @@ Public Class Form1
         ' Items are added in device order and nothing else goes in the list, so SelectedIndex
         ' equals the device number that RecordStart and PlayStart receive. With no devices the
         ' loop runs zero times.
-        For y = x To AxcWave1.NumOfWaveDevices() - 1
+        For y = 0 To AxcWave1.NumOfWaveDevices() - 1
             AxcWave1.GetDetailsDevice(CInt(y), DevDetails)
             res = DevDetails.DeviceName & _
                   " - " & CStr(DevDetails.DeviceFormat)
@@ -143,7 +142,7 @@ Public Class Form1
             txtResults.Text = txtResults.Text & CStr(Now) & ": PreScreenClose." & ControlChars.NewLine
         End If
 
-        Err = AxcWave1.RecordStart(CInt(CLng(cboDevices.SelectedIndex)), txtAudioFile.Text, WaveFormat_PCM, 1600)
+        Err = AxcWave1.RecordStart(cboDevices.SelectedIndex, txtAudioFile.Text, WaveFormat_PCM, 1600)
         If Err Then
             txtResults.Text = txtResults.Text & CStr(Now) & ": Error RecordStart ." & AxcWave1.WaveOutErrText(CInt(Err)) & ControlChars.NewLine
         Else
